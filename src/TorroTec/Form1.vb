@@ -283,7 +283,7 @@ Public Class Form1
             End If
             ' cmsFolder serves both tabs and document folders, so the node's current image key
             ' decides which icon pair is reapplied.
-            If tvWorkspaces.SelectedNode.ImageKey = "folder" Then
+            If tvWorkspaces.SelectedNode.ImageKey = "folder" Or tvWorkspaces.SelectedNode.ImageKey = "securefolder" Then
                 If iFolder.Security.Inherited Then
                     tvWorkspaces.SelectedNode.ImageKey = "folder"
                     tvWorkspaces.SelectedNode.SelectedImageKey = "folder"
@@ -784,8 +784,6 @@ Public Class Form1
 
         Try
 
-            strEmailDatabases = New ManStrings()
-
             If sourceFolder.ObjectType.ObjectType = imObjectType.imTypeWorkspace Then
 
                 Dim iWS As IManWorkspace = sourceFolder
@@ -818,6 +816,7 @@ Public Class Form1
                         CopyFolders(iChildFolder, iNewFolder)
                     Case imObjectType.imTypeDocumentSearchFolder
                         iSearchFolder = iChildFolder
+                        strEmailDatabases = New ManStrings()
 
                         For i = 1 To iSearchFolder.DatabaseNames.Count
                             ' The search folder's own database is swapped for the destination
