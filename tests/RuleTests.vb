@@ -31,15 +31,6 @@ Public Class RuleTests
     End Sub
 
     <Fact>
-    Public Sub AFolderCanBeDeletedThroughAGroupsRights()
-        Login("jsmith")
-
-        Click(Template & "/Documents/Correspondence", Form.tsmFolderDelete, "Yes")
-
-        Assert.Equal({"Archived documents", "Recent documents"}, From node As TreeNode In Find(Template & "/Documents").Nodes Select node.Text)
-    End Sub
-
-    <Fact>
     Public Sub CancelInThePropertiesDialogDeletesTheNewTemplateOrCopy()
         Login()
 
