@@ -9,6 +9,9 @@ Imports System.Reflection
 Public MustInherit Class FormDriver
     Implements IDisposable
 
+    ' The sample store's template workspace, as the tree shows it.
+    Protected Const Template As String = "ACTIVE/Client Matter Template"
+
     Protected ReadOnly Form As New TorroTec.Form1
     Protected ReadOnly StorePath As String = IO.Path.GetTempFileName()
     ' Form1 reads workspace.xml from the program's folder; under dotnet test that is the test host's.

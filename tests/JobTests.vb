@@ -4,8 +4,6 @@ Imports System.Reflection
 Public Class JobTests
     Inherits FormDriver
 
-    Private Const Template As String = "ACTIVE/Client Matter Template"
-
     <Fact>
     Public Sub StartOpensForm1WithItsMenusAndImages()
         Dim application As Type = GetType(TorroTec.Form1).Assembly.GetType("My.MyApplication")

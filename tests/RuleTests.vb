@@ -2,8 +2,6 @@
 Public Class RuleTests
     Inherits FormDriver
 
-    Private Const Template As String = "ACTIVE/Client Matter Template"
-
     <Fact>
     Public Sub LoginIsRefusedForAnUnknownUserOrAnUnreadableStore()
         Assert.Equal({"Unable to login"}, Login("nobody"))
