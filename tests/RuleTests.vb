@@ -15,6 +15,9 @@ Public Class RuleTests
     <Fact>
     Public Sub ShowTemplatesAsksForALoginFirst()
         Assert.Equal({"Please login first"}, Answer(AddressOf Form.mnuShowTemplates.PerformClick))
+        Login()
+        Assert.Equal({"Unable to login"}, Login("nobody"))
+        Assert.Equal({"Please login first"}, Answer(AddressOf Form.mnuShowTemplates.PerformClick))
     End Sub
 
     <Fact>

@@ -52,7 +52,7 @@ Public Class Form1
 
     Private Sub IMLogout()
         Try
-            ' Logout errors are only printed, and both references are cleared either way.
+            ' Logout errors are only printed, and both references and the logged-in flag are cleared either way.
             If Not iSession Is Nothing Then
                 iSession.Logout()
                 iDMS.Close()
@@ -62,6 +62,7 @@ Public Class Form1
         End Try
         iSession = Nothing
         iDMS = Nothing
+        bolLoggedIn = False
     End Sub
 
     Private Sub mnuLogin_Click(sender As System.Object, e As System.EventArgs) Handles mnuLogin.Click
@@ -594,7 +595,7 @@ Public Class Form1
 
         iWS = iDMS.GetObjectByID(tvWorkspaces.SelectedNode.Name)
 
-        If iWS.Database.IsOperationAllowed(imDatabaseOperation.imDatabaseDeleteWorkspace) Then
+        If iWS Is Nothing OrElse iWS.Database.IsOperationAllowed(imDatabaseOperation.imDatabaseDeleteWorkspace) Then
 
             If Not iWS Is Nothing Then
                 ccol.Add("SelectedIManObject", iWS)
