@@ -17,6 +17,7 @@ Public Class RuleTests
         Assert.Equal({"Please login first"}, Answer(AddressOf Form.mnuShowTemplates.PerformClick))
         Login()
         Assert.Equal({"Unable to login"}, Login("nobody"))
+        Assert.Empty(Form.tvWorkspaces.Nodes)
         Assert.Equal({"Please login first"}, Answer(AddressOf Form.mnuShowTemplates.PerformClick))
     End Sub
 

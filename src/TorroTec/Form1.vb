@@ -52,7 +52,8 @@ Public Class Form1
 
     Private Sub IMLogout()
         Try
-            ' Logout errors are only printed, and both references and the logged-in flag are cleared either way.
+            ' Logout errors are only printed, and both references, the logged-in flag and the tree are
+            ' cleared either way.
             If Not iSession Is Nothing Then
                 iSession.Logout()
                 iDMS.Close()
@@ -63,6 +64,7 @@ Public Class Form1
         iSession = Nothing
         iDMS = Nothing
         bolLoggedIn = False
+        tvWorkspaces.Nodes.Clear()
     End Sub
 
     Private Sub mnuLogin_Click(sender As System.Object, e As System.EventArgs) Handles mnuLogin.Click
