@@ -182,7 +182,7 @@ Partial Class Form1
         'cmsDatabase
         '
         Me.cmsDatabase.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.tsmNewTemplate})
-        Me.cmsDatabase.Name = "cmsWorkspace"
+        Me.cmsDatabase.Name = "cmsDatabase"
         Me.cmsDatabase.Size = New System.Drawing.Size(143, 26)
         '
         'tsmNewTemplate
@@ -231,7 +231,7 @@ Partial Class Form1
         'cmsSearchFolder
         '
         Me.cmsSearchFolder.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.tsmSearchFolderDelete, Me.tsmSearchFolderProperties})
-        Me.cmsSearchFolder.Name = "cmsFolder"
+        Me.cmsSearchFolder.Name = "cmsSearchFolder"
         Me.cmsSearchFolder.Size = New System.Drawing.Size(124, 48)
         '
         'tsmSearchFolderDelete
