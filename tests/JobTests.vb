@@ -12,7 +12,7 @@ Public Class JobTests
         Dim main As TorroTec.Form1 = application.GetProperty("MainForm", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(app)
 
         Assert.Equal("TorneFen Workspace Template Manager", main.Text)
-        Assert.Equal({"Login", "Show Templates", "Exit"}, From item As ToolStripItem In main.LoginToolStripMenuItem.DropDownItems Select item.Text)
+        Assert.Equal({"Login", "Show Templates", "Exit"}, From item As ToolStripItem In main.MenuToolStripMenuItem.DropDownItems Select item.Text)
         Assert.Equal(8, main.ImageList1.Images.Count)
         Assert.Equal("securesearchfolder", main.ImageList1.Images.Keys(7))
     End Sub
